@@ -150,7 +150,7 @@ Public Class Frm_Lavadero
         Dim fechaa As Date = DTMFIngreso.Value
         Try
 
-            Reg.FechaT = DTMFIngreso.Value
+            Reg.FechaTurno = DTMFIngreso.Value
             Reg.Idmpleado = idEmpleadoLav
             Reg.IdVehiculo = IdVehiculo
             Reg.Descripcion = TxtObservacion.Text
@@ -251,18 +251,17 @@ Public Class Frm_Lavadero
 
 
                     FechaCorta2 = Format(DTMFServicio.Value.ToShortDateString, "Short Date")
-                    ' TxtTipoVehiculo is visible only after Vehiculoexiste found the plate. In
-                    ' that case only the type id is looked up and nothing is inserted. Otherwise
-                    ' the vehicle is inserted with the type id held in IdtVehiculo.
-                    If TxtTipoVehiculo.Visible = True Then
-                        Comando = New SqlCommand(V & "@Descripcion", Conexion)
-                        Comando.Parameters.AddWithValue("@Descripcion", TxtTipoVehiculo.Text & " ")
-                        Respuesta = Comando.ExecuteReader
-                        While Respuesta.Read
-                            IdtVehiculo = Respuesta.Item("Id_tVehiculo")
-                        End While
-                        Respuesta.Close()
-                    Else
+                    ' TxtTipoVehiculo is visible only after Vehiculoexiste found the plate; otherwise
+                    ' the type is the one chosen in CmbTipoVehiculos. Its id is looked up into
+                    ' IdtVehiculo, and only a vehicle not found is inserted with it.
+                    Comando = New SqlCommand(V & "@Descripcion", Conexion)
+                    Comando.Parameters.AddWithValue("@Descripcion", If(TxtTipoVehiculo.Visible, TxtTipoVehiculo.Text, CmbTipoVehiculos.Text) & " ")
+                    Respuesta = Comando.ExecuteReader
+                    While Respuesta.Read
+                        IdtVehiculo = Respuesta.Item("Id_tVehiculo")
+                    End While
+                    Respuesta.Close()
+                    If TxtTipoVehiculo.Visible = False Then
                         Reg.Placa = TxtPlaca.Text.ToUpper
                         Reg.Marca = TxtMarca.Text.ToUpper
                         Reg.Propietario = TxtPropietario.Text.ToUpper
