@@ -297,8 +297,8 @@ Class Sesion
     End Sub
 
     ''' <summary>
-    ''' Writes COLMETADATA and returns each column's TDS type: INTN, BITN, FLTN, DATEN, DATETIMN
-    ''' or NVARCHAR.
+    ''' Writes COLMETADATA and returns each column's TDS type: INTN, BITN, FLTN, DATETIMN (dates
+    ''' too, which SqlClient reads as DateTime all the same) or NVARCHAR.
     ''' </summary>
     Private Shared Function Columnas(w As BinaryWriter, lector As NpgsqlDataReader) As Byte()
         Dim tipos(lector.FieldCount - 1) As Byte
@@ -317,10 +317,7 @@ Class Sesion
             ElseIf clr Is GetType(Double) OrElse clr Is GetType(Single) OrElse clr Is GetType(Decimal) Then
                 tipos(i) = &H6D
                 w.Write(New Byte() {&H6D, 8})
-            ElseIf clr Is GetType(DateTime) AndAlso lector.GetDataTypeName(i) = "date" Then
-                tipos(i) = &H28
-                w.Write(tipos(i))
-            ElseIf clr Is GetType(DateTime) Then
+            ElseIf clr Is GetType(DateTime) OrElse clr Is GetType(DateOnly) Then
                 tipos(i) = &H6F
                 w.Write(New Byte() {&H6F, 8})
             Else
@@ -357,11 +354,8 @@ Class Sesion
                 Case &H6D
                     w.Write(CByte(8))
                     w.Write(Convert.ToDouble(valor))
-                Case &H28
-                    Dim dias = CDate(valor).Subtract(New DateTime(1, 1, 1)).Days
-                    w.Write(New Byte() {3, CByte(dias And 255), CByte((dias >> 8) And 255), CByte(dias >> 16)})
                 Case &H6F
-                    Dim fecha = CDate(valor)
+                    Dim fecha = If(TypeOf valor Is DateOnly, CType(valor, DateOnly).ToDateTime(TimeOnly.MinValue), CDate(valor))
                     w.Write(CByte(8))
                     w.Write(fecha.Date.Subtract(New DateTime(1900, 1, 1)).Days)
                     w.Write(CUInt(Math.Round(fecha.TimeOfDay.TotalMilliseconds * 0.3)))
