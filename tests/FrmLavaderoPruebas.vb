@@ -73,6 +73,14 @@ Public Class FrmLavaderoPruebas
         f.BtnRegistrar.PerformClick()
     End Sub
 
+    ''' <summary>Ticks the oil change: a cost of 30000 every frecuencia months, by the first mechanic.</summary>
+    Private Shared Sub CambioDeAceite(f As Frm_Lavadero, frecuencia As String)
+        f.CbCambioAceite.Checked = True
+        f.TxtFrecuencia.Text = frecuencia
+        f.TxtCostoCambioAce.Text = "30000"
+        f.CmbEmpleadoMec.SelectedIndex = 0
+    End Sub
+
     Private Shared Function Placas(f As Frm_Lavadero) As IEnumerable(Of String)
         Return f.DGV_Vehiculos.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(3).Value)).ToList()
     End Function
@@ -142,10 +150,7 @@ Public Class FrmLavaderoPruebas
         Dim dia = Today.AddDays(-20)
         Dim f = Abrir()
         f.DTMFServicio.Value = dia
-        f.CbCambioAceite.Checked = True
-        f.TxtFrecuencia.Text = "3"
-        f.TxtCostoCambioAce.Text = "30000"
-        f.CmbEmpleadoMec.SelectedIndex = 0
+        CambioDeAceite(f, "3")
         Registrar(f, "ACE001", dia, "Automovil")
         Dim aceite = Sql("SELECT A.Costo, A.Frecuencia, A.PCambio, A.Estado, E.P_Nombre FROM DETALLESERVICIOACE A
             INNER JOIN EmpleadoAceite EA ON EA.Id_ServicioAce = A.Id_Servicio
@@ -196,10 +201,7 @@ Public Class FrmLavaderoPruebas
         Dim f = Abrir()
         f.CbBrillada.Checked = True
         f.TxtBrillada.Text = "5000"
-        f.CbCambioAceite.Checked = True
-        f.TxtFrecuencia.Text = "2"
-        f.TxtCostoCambioAce.Text = "30000"
-        f.CmbEmpleadoMec.SelectedIndex = 0
+        CambioDeAceite(f, "2")
         Registrar(f, "VEN001", dia, "Automovil")
         Registrar(f, "VEN002", dia, "Moto")
         Finalizar("VEN001")
