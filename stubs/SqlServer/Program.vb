@@ -6,7 +6,6 @@
 ' Use: SqlServer <script.sql> <port> "<Npgsql connection string, without Database>"
 Imports System.Net
 Imports System.Net.Sockets
-Imports System.Numerics
 Imports System.Threading
 Imports NpgsqlTypes
 
@@ -152,8 +151,7 @@ Class Sesion
             Dim pg As New NpgsqlConnection(PgBase & ";Database=" & baseDatos)
             pg.Open()
             If nueva Then
-                ' T-SQL joins strings with +; bpchar columns compare ignoring trailing spaces, as
-                ' SQL Server compares strings.
+                ' T-SQL joins strings with +. The table keeps the procedures that the script creates.
                 Using c As New NpgsqlCommand("CREATE OPERATOR + (LEFTARG = text, RIGHTARG = text, FUNCTION = textcat);
                         CREATE TABLE _procedimientos (nombre text PRIMARY KEY, cuerpo text)", pg)
                     c.ExecuteNonQuery()
@@ -195,65 +193,36 @@ Class Sesion
         Done(w, &HFE, 0, 0)
     End Sub
 
+    ''' <summary>
+    ''' Reads one RPC parameter of the types that SqlClient sends for this program's values:
+    ''' INTN, FLTN, DATETIMN, DATEN and NVARCHAR.
+    ''' </summary>
     Private Shared Function LeerParametro(r As BinaryReader, nombre As String) As NpgsqlParameter
         Dim p As New NpgsqlParameter With {.ParameterName = nombre, .Value = DBNull.Value}
         Dim tipo = r.ReadByte()
         Select Case tipo
-            Case &H26, &H68, &H6D, &H6F ' INTN, BITN, FLTN, DATETIMN
+            Case &H26, &H6D, &H6F ' INTN, FLTN, DATETIMN
                 r.ReadByte()
                 Dim b = r.ReadBytes(r.ReadByte())
                 If b.Length = 0 Then Return p
                 Select Case tipo
-                    Case &H26
-                        Select Case b.Length
-                            Case 1 : p.Value = CInt(b(0))
-                            Case 2 : p.Value = CInt(BitConverter.ToInt16(b))
-                            Case 4 : p.Value = BitConverter.ToInt32(b)
-                            Case Else : p.Value = BitConverter.ToInt64(b)
-                        End Select
-                    Case &H68 : p.Value = b(0) <> 0
-                    Case &H6D : p.Value = If(b.Length = 8, BitConverter.ToDouble(b), BitConverter.ToSingle(b))
+                    Case &H26 : p.Value = If(b.Length = 8, BitConverter.ToInt64(b), BitConverter.ToInt32(b))
+                    Case &H6D : p.Value = BitConverter.ToDouble(b)
                     Case Else : p.Value = New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(b, 0)).AddMilliseconds(Math.Round(BitConverter.ToUInt32(b, 4) * 10 / 3.0))
                 End Select
-            Case &H28, &H2A ' DATEN, DATETIME2N
-                Dim escala = If(tipo = &H2A, r.ReadByte(), 0)
+            Case &H28 ' DATEN
                 Dim b = r.ReadBytes(r.ReadByte())
                 If b.Length = 0 Then Return p
-                Dim n = b.Length - 3
-                Dim dia = New DateTime(1, 1, 1).AddDays(b(n) Or CInt(b(n + 1)) << 8 Or CInt(b(n + 2)) << 16)
-                If tipo = &H28 Then
-                    p.NpgsqlDbType = NpgsqlDbType.Date
-                    p.Value = dia
-                Else
-                    p.Value = dia.AddTicks(CLng(New BigInteger(b.Take(n).Concat({CByte(0)}).ToArray()) * BigInteger.Pow(10, 7 - escala)))
-                End If
-            Case &H6A, &H6C ' DECIMALN, NUMERICN
-                r.ReadBytes(2)
-                Dim escala = r.ReadByte()
-                Dim b = r.ReadBytes(r.ReadByte())
-                If b.Length = 0 Then Return p
-                Dim valor = CDec(New BigInteger(b.Skip(1).Concat({CByte(0)}).ToArray())) / CDec(10 ^ escala)
-                p.Value = If(b(0) = 1, valor, -valor)
-            Case &HE7, &HA7, &HEF, &HAF ' NVARCHAR, VARCHAR, NCHAR, CHAR
-                Dim maximo = r.ReadUInt16()
-                r.ReadBytes(5)
-                Dim texto As New MemoryStream
-                If maximo = &HFFFF Then
-                    If r.ReadUInt64() = UInt64.MaxValue Then Return p
-                    Dim trozo = r.ReadInt32()
-                    While trozo > 0
-                        texto.Write(r.ReadBytes(trozo))
-                        trozo = r.ReadInt32()
-                    End While
-                Else
-                    Dim n = r.ReadUInt16()
-                    If n = &HFFFF Then Return p
-                    texto.Write(r.ReadBytes(n))
-                End If
+                p.NpgsqlDbType = NpgsqlDbType.Date
+                p.Value = New DateTime(1, 1, 1).AddDays(b(0) Or CInt(b(1)) << 8 Or CInt(b(2)) << 16)
+            Case &HE7 ' NVARCHAR
+                r.ReadBytes(7)
+                Dim n = r.ReadUInt16()
+                If n = &HFFFF Then Return p
                 ' Unknown lets PostgreSQL type the string from where it stands, as SQL Server
                 ' converts a string to the date or number that it is compared with.
                 p.NpgsqlDbType = NpgsqlDbType.Unknown
-                p.Value = If(tipo = &HE7 OrElse tipo = &HEF, Encoding.Unicode, Encoding.Latin1).GetString(texto.ToArray())
+                p.Value = Encoding.Unicode.GetString(r.ReadBytes(n))
             Case Else
                 Throw New NotSupportedException("TDS type " & tipo & " is not served")
         End Select
@@ -274,6 +243,7 @@ Class Sesion
         End If
         sql = Regex.Replace(sql, "\[([^\]]+)\]", Function(m) """" & m.Groups(1).Value.ToLowerInvariant() & """")
         sql = Regex.Replace(sql, "\bIDENTITY\s*\(\s*\d+\s*,\s*\d+\s*\)", "GENERATED BY DEFAULT AS IDENTITY", RegexOptions.IgnoreCase)
+        ' bpchar compares strings ignoring trailing spaces, as SQL Server does.
         sql = Regex.Replace(sql, "\bN?VARCHAR\s*\(\s*(\d+|MAX)\s*\)", "BPCHAR", RegexOptions.IgnoreCase)
         sql = Regex.Replace(sql, "\bDATETIME\b", "TIMESTAMP", RegexOptions.IgnoreCase)
         sql = Regex.Replace(sql, "\bSCOPE_IDENTITY\s*\(\s*\)", "lastval()", RegexOptions.IgnoreCase)
@@ -297,7 +267,7 @@ Class Sesion
     End Sub
 
     ''' <summary>
-    ''' Writes COLMETADATA and returns each column's TDS type: INTN, BITN, FLTN, DATETIMN (dates
+    ''' Writes COLMETADATA and returns each column's TDS type: INTN, FLTN, DATETIMN (dates
     ''' too, which SqlClient reads as DateTime all the same) or NVARCHAR.
     ''' </summary>
     Private Shared Function Columnas(w As BinaryWriter, lector As NpgsqlDataReader) As Byte()
@@ -308,13 +278,10 @@ Class Sesion
             w.Write(0)
             w.Write(CUShort(1))
             Dim clr = lector.GetFieldType(i)
-            If clr Is GetType(Integer) OrElse clr Is GetType(Long) OrElse clr Is GetType(Short) Then
+            If clr Is GetType(Integer) OrElse clr Is GetType(Long) Then
                 tipos(i) = &H26
                 w.Write(New Byte() {&H26, If(clr Is GetType(Long), 8, 4)})
-            ElseIf clr Is GetType(Boolean) Then
-                tipos(i) = &H68
-                w.Write(New Byte() {&H68, 1})
-            ElseIf clr Is GetType(Double) OrElse clr Is GetType(Single) OrElse clr Is GetType(Decimal) Then
+            ElseIf clr Is GetType(Double) Then
                 tipos(i) = &H6D
                 w.Write(New Byte() {&H6D, 8})
             ElseIf clr Is GetType(DateTime) OrElse clr Is GetType(DateOnly) Then
@@ -348,12 +315,9 @@ Class Sesion
                         w.Write(CByte(4))
                         w.Write(CInt(valor))
                     End If
-                Case &H68
-                    w.Write(CByte(1))
-                    w.Write(CBool(valor))
                 Case &H6D
                     w.Write(CByte(8))
-                    w.Write(Convert.ToDouble(valor))
+                    w.Write(CDbl(valor))
                 Case &H6F
                     Dim fecha = If(TypeOf valor Is DateOnly, CType(valor, DateOnly).ToDateTime(TimeOnly.MinValue), CDate(valor))
                     w.Write(CByte(8))
