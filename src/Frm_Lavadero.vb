@@ -475,7 +475,7 @@ Public Class Frm_Lavadero
                     inner join VEHICULO v
                     on v.Id_Vehiculo=ea.Id_Vehiculo
                     where cast(dsa.fecha as date)='" & FechaCorta2 & "' and dsa.estado='Finalizado'
-                    union
+                    union all
                     select  sum(coalesce(lavada,0)+coalesce(brillado,0)+coalesce(Grafitado,0)+coalesce(Motor,0)+coalesce([full],0)) as total from DETALLESERVICIOLAV DS 
                     INNER JOIN TURNOVEHICULO TV
                     ON TV.Id_ServicioLav=DS.Id_Servicio

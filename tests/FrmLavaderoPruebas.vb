@@ -203,11 +203,18 @@ Public Class FrmLavaderoPruebas
         f.TxtBrillada.Text = "5000"
         CambioDeAceite(f, "2")
         Registrar(f, "VEN001", dia, "Automovil")
+        f.CbBrillada.Checked = True
+        f.TxtBrillada.Text = "5000"
         Registrar(f, "VEN002", dia, "Moto")
         Finalizar("VEN001")
         f.DTMFServicio.Value = dia
         Assert.Equal({"0", "0", "1", "0", "1"}, {f.TxtMoto.Text, f.TxtMCarro.Text, f.TxtAutomovil.Text, f.TxtCami.Text, f.TxtTotalVehiculos.Text})
         Assert.Equal(FormatCurrency(45000), f.TxtVentaDia.Text)
+        ' Washes now total 30000, as much as the oil change: both amounts count.
+        Finalizar("VEN002")
+        Lanzar(f.DTMFServicio, "ValueChanged", EventArgs.Empty)
+        Assert.Equal("2", f.TxtTotalVehiculos.Text)
+        Assert.Equal(FormatCurrency(60000), f.TxtVentaDia.Text)
         Assert.Empty(Mensajes)
     End Sub
 
