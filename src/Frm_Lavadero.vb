@@ -143,9 +143,9 @@ Public Class Frm_Lavadero
     End Sub
 
     Public Sub TurnoLav()
-        ' This replaces the service-picker date set at 986 with the ingress date. The grid, counts
-        ' and sales refreshed after a successful save therefore show the ingress day.
-        FechaCorta2 = Format(DTMFIngreso.Value.ToShortDateString, "Short Date")
+        ' FechaCorta2 stays the service picker's day, as in TurnoLavAce, so the grid, counts and
+        ' sales refreshed after a successful save show the day that picker shows.
+        FechaCorta2 = Format(DTMFServicio.Value.ToShortDateString, "Short Date")
         Dim idEmpleadoLav As Integer = CmbEmpleadoLav.SelectedValue
         Dim fechaa As Date = DTMFIngreso.Value
         Try

@@ -131,6 +131,7 @@ Public Class FrmLavaderoPruebas
     Public Sub Registrar_GuardaUnVehiculoNuevoYLuegoUnoConocido()
         Dim dia = Today.AddDays(-10)
         Dim f = Abrir()
+        f.DTMFServicio.Value = dia
         Registrar(f, "REG001", dia, "Motocarro")
         Assert.Equal(2, CInt(Sql("SELECT Id_Tipo_Vehiculo FROM VEHICULO WHERE Placa = 'REG001'").Rows(0)(0)))
         Assert.Equal({"REG001"}, Placas(f))
@@ -266,6 +267,7 @@ Public Class FrmLavaderoPruebas
     Public Sub FechaDeServicioFutura_SeIgnora()
         Dim dia = Today.AddDays(-62)
         Dim f = Abrir()
+        f.DTMFServicio.Value = dia
         Registrar(f, "FUT001", dia)
         f.DTMFServicio.Value = Today.AddDays(5)
         Assert.Equal({"FUT001"}, Placas(f))
