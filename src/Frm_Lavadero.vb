@@ -108,7 +108,7 @@ Public Class Frm_Lavadero
             DGV_Vehiculos.Columns(0).Visible = False
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
