@@ -147,7 +147,6 @@ Public Class Frm_Lavadero
         ' sales refreshed after a successful save show the day that picker shows.
         FechaCorta2 = Format(DTMFServicio.Value.ToShortDateString, "Short Date")
         Dim idEmpleadoLav As Integer = CmbEmpleadoLav.SelectedValue
-        Dim fechaa As Date = DTMFIngreso.Value
         Try
 
             Reg.FechaTurno = DTMFIngreso.Value
@@ -490,11 +489,9 @@ Public Class Frm_Lavadero
                 Conv.SelectCommand.CommandType = CommandType.Text
                 Dim tabla As DataTable = New DataTable
                 Conv.Fill(tabla)
-                TxtVentaDia.Text = tabla.Rows(0)(0)
-                TxtVentaDia.Text = FormatCurrency(TxtVentaDia.Text, , , , )
+                TxtVentaDia.Text = FormatCurrency(tabla.Rows(0)(0))
             Else
-                TxtVentaDia.Text = 0
-                TxtVentaDia.Text = FormatCurrency(TxtVentaDia.Text, , , , )
+                TxtVentaDia.Text = FormatCurrency(0)
             End If
 
         Catch ex As Exception
@@ -638,9 +635,9 @@ Public Class Frm_Lavadero
             Dim ada As SqlDataAdapter = New SqlDataAdapter(consulta, Conexion)
             Dim dt As DataTable = New DataTable("empleado")
 
-            Dim ok As Integer = ada.Fill(dt)
+            ada.Fill(dt)
             With Me.CmbEmpleadoLav
-                Dim i As Integer = .Items.Add("")
+                .Items.Add("")
                 .DataSource = dt
                 .DisplayMember = "nombre"
                 .ValueMember = "id_empleado"
@@ -652,7 +649,7 @@ Public Class Frm_Lavadero
             End With
 
         Catch ex As Exception
-            Dim msg As DialogResult = MessageBox.Show(ex.Message)
+            MessageBox.Show(ex.Message)
         Finally
             Conexion.Close()
             Estado = "Desconectado"
@@ -667,9 +664,9 @@ Public Class Frm_Lavadero
             Dim ada As SqlDataAdapter = New SqlDataAdapter(consulta, Conexion)
             Dim dt As DataTable = New DataTable("empleado")
 
-            Dim ok As Integer = ada.Fill(dt)
+            ada.Fill(dt)
             With Me.CmbEmpLav
-                Dim i As Integer = .Items.Add("")
+                .Items.Add("")
                 .DataSource = dt
                 .DisplayMember = "nombre"
                 .ValueMember = "id_empleado"
@@ -679,7 +676,7 @@ Public Class Frm_Lavadero
             End With
 
         Catch ex As Exception
-            Dim msg As DialogResult = MessageBox.Show(ex.Message)
+            MessageBox.Show(ex.Message)
         Finally
             Conexion.Close()
             Estado = "Desconectado"
@@ -694,9 +691,9 @@ Public Class Frm_Lavadero
             Dim ada As SqlDataAdapter = New SqlDataAdapter(consulta, Conexion)
             Dim dt As DataTable = New DataTable("empleado")
 
-            Dim ok As Integer = ada.Fill(dt)
+            ada.Fill(dt)
             With Me.CmbEmpleadoMec
-                Dim i As Integer = .Items.Add("")
+                .Items.Add("")
                 .DataSource = dt
                 .DisplayMember = "nombre"
                 .ValueMember = "id_empleado"
@@ -706,7 +703,7 @@ Public Class Frm_Lavadero
             End With
 
         Catch ex As Exception
-            Dim msg As DialogResult = MessageBox.Show(ex.Message)
+            MessageBox.Show(ex.Message)
         Finally
             Conexion.Close()
             Estado = "Desconectado"
@@ -721,9 +718,9 @@ Public Class Frm_Lavadero
             Dim ada As SqlDataAdapter = New SqlDataAdapter(consulta, Conexion)
             Dim dt As DataTable = New DataTable("empleado")
 
-            Dim ok As Integer = ada.Fill(dt)
+            ada.Fill(dt)
             With Me.CmbEmpleMec
-                Dim i As Integer = .Items.Add("")
+                .Items.Add("")
                 .DataSource = dt
                 .DisplayMember = "nombre"
                 .ValueMember = "id_empleado"
@@ -733,7 +730,7 @@ Public Class Frm_Lavadero
             End With
 
         Catch ex As Exception
-            Dim msg As DialogResult = MessageBox.Show(ex.Message)
+            MessageBox.Show(ex.Message)
         Finally
             Conexion.Close()
             Estado = "Desconectado"
