@@ -6,8 +6,8 @@ Public Class Frm_Lavadero
     ''' The query ends in "=" so that a parameter name can be appended directly. The value is bound
     ''' as a parameter.
     ''' </summary>
-    Private Const V As String = "Select Id_tVehiculo from TIPOVEHICULO where (Descripcion) ="
-    Private Const Vh As String = "Select Id_Vehiculo from VEHICULO where (Placa) ="
+    Private Const SqlIdTipoVehiculo As String = "Select Id_tVehiculo from TIPOVEHICULO where (Descripcion) ="
+    Private Const SqlIdVehiculo As String = "Select Id_Vehiculo from VEHICULO where (Placa) ="
     Private Const CmdText As String = "SELECT T.Id_Turno  No, T.Fecha FECHA,tIv.DESCRIPCION TIPO, PLACA, MARCA, PROPIETARIO from VEHICULO" & vbTab & "V" & vbCrLf &
         "                                        INNER JOIN TURNOVEHICULO TV" & vbCrLf &
         "                                        ON TV.Id_Vehiculo=V.Id_Vehiculo" & vbCrLf &
@@ -21,7 +21,7 @@ Public Class Frm_Lavadero
     ''' Holds the plate used by the pending-turn check and by EstadoServicio. It is set both by
     ''' registration and by a grid click.
     ''' </summary>
-    Private Temp As String
+    Private Placa As String
 
     Private Sub Inicio()
 
@@ -121,7 +121,7 @@ Public Class Frm_Lavadero
         Enlace()
         Try
 
-            Comando = New SqlCommand(Vh & "@Placa", Conexion)
+            Comando = New SqlCommand(SqlIdVehiculo & "@Placa", Conexion)
             Comando.Parameters.AddWithValue("@Placa", TxtPlaca.Text)
             Respuesta = Comando.ExecuteReader
             ' IdVehiculo is assigned only when a row matches. If the plate matches nothing, it
@@ -150,7 +150,7 @@ Public Class Frm_Lavadero
         Try
 
             Reg.FechaTurno = DTMFIngreso.Value
-            Reg.Idmpleado = idEmpleadoLav
+            Reg.IdEmpleado = idEmpleadoLav
             Reg.IdVehiculo = IdVehiculo
             Reg.Descripcion = TxtObservacion.Text
             Reg.Lavada = Val(TxtLavada.Valor)
@@ -164,7 +164,7 @@ Public Class Frm_Lavadero
                 MostrarVehiculos()
                 LimpiarForm(Me.Controls)
                 Inicio()
-                Pruebatext()
+                ContarVehiculos()
                 VentasDia()
                 TxtPlaca.Select()
 
@@ -179,7 +179,7 @@ Public Class Frm_Lavadero
     Public Sub TurnoLavAce()
         Dim idEmpleadoLav As Integer = CmbEmpleadoLav.SelectedValue
         Reg.FechaTurno = DTMFIngreso.Value
-        Reg.Idmpleado = idEmpleadoLav
+        Reg.IdEmpleado = idEmpleadoLav
         Reg.IdVehiculo = IdVehiculo
         Reg.Descripcion = TxtObservacion.Text
         Reg.Lavada = Val(TxtLavada.Valor)
@@ -188,21 +188,21 @@ Public Class Frm_Lavadero
         Reg.Motor = Val(TxtMotor.Valor)
         Reg.Full = Val(TxtFull.Valor)
         Reg.Observacion = TxtDetalleLavada.Text
-        Dim idecanico As Integer = CmbEmpleadoMec.SelectedValue
+        Dim idMecanico As Integer = CmbEmpleadoMec.SelectedValue
         ' Fc is set before SumarFecha is called, and Fechas is read only after that call into
         ' Reg.Pcambio.
         Fc = Val(TxtFrecuencia.Text)
         SumarFecha()
         Reg.Frecuencia = Val(TxtFrecuencia.Text)
         Reg.Costo = Val(TxtCostoCambioAce.Valor)
-        Reg.IdEmpleadoAce = idecanico
+        Reg.IdEmpleadoAce = idMecanico
         Reg.Pcambio = Fechas
 
         If Fun.TurnoLavadoAceite(Reg) = True Then
             MostrarVehiculos()
             LimpiarForm(Me.Controls)
             Inicio()
-            Pruebatext()
+            ContarVehiculos()
             VentasDia()
             TxtPlaca.Select()
         End If
@@ -220,7 +220,7 @@ Public Class Frm_Lavadero
             Try
                 ' The duplicate check uses the ingress picker's day, not the service picker's day.
                 Fecha3 = Format(DTMFIngreso.Value.ToShortDateString, "Short Date")
-                Temp = TxtPlaca.Text
+                Placa = TxtPlaca.Text
                 Dim Sq As String = "SELECT T.Id_Turno  No, T.Fecha FECHA,tIv.DESCRIPCION AS TIPO, PLACA, MARCA, PROPIETARIO from VEHICULO" & vbTab & "V
                     INNER Join TURNOVEHICULO TV
                     On TV.Id_Vehiculo=V.Id_Vehiculo
@@ -232,7 +232,7 @@ Public Class Frm_Lavadero
                 Dim Conv As SqlDataAdapter = New SqlDataAdapter(Sq, Conexion)
                 Conv.SelectCommand.CommandType = CommandType.Text
                 Conv.SelectCommand.Parameters.AddWithValue("@Fecha", Fecha3)
-                Conv.SelectCommand.Parameters.AddWithValue("@Placa", Temp)
+                Conv.SelectCommand.Parameters.AddWithValue("@Placa", Placa)
                 Dim tabla As DataTable = New DataTable
                 Conv.Fill(tabla)
                 ' A plate that already has a Pendiente turn on the same ingress day cannot get a
@@ -245,7 +245,7 @@ Public Class Frm_Lavadero
 
 
                     ' FechaCorta is stored as the vehicle's Fecha. FechaCorta2 is the day
-                    ' MostrarVehiculos, Pruebatext and VentasDia work on.
+                    ' MostrarVehiculos, ContarVehiculos and VentasDia work on.
                     FechaCorta = Format(DTMFIngreso.Value.ToShortDateString, "Short Date")
 
 
@@ -253,7 +253,7 @@ Public Class Frm_Lavadero
                     ' TxtTipoVehiculo is visible only after Vehiculoexiste found the plate; otherwise
                     ' the type is the one chosen in CmbTipoVehiculos. Its id is looked up into
                     ' IdtVehiculo, and only a vehicle not found is inserted with it.
-                    Comando = New SqlCommand(V & "@Descripcion", Conexion)
+                    Comando = New SqlCommand(SqlIdTipoVehiculo & "@Descripcion", Conexion)
                     Comando.Parameters.AddWithValue("@Descripcion", If(TxtTipoVehiculo.Visible, TxtTipoVehiculo.Text, CmbTipoVehiculos.Text) & " ")
                     Respuesta = Comando.ExecuteReader
                     While Respuesta.Read
@@ -297,7 +297,7 @@ Public Class Frm_Lavadero
 
     End Sub
 
-    Public Sub Pruebatext()
+    Public Sub ContarVehiculos()
         Enlace()
 
         Try
@@ -390,8 +390,8 @@ Public Class Frm_Lavadero
                     where v.Placa=@Placa  and cast(t.fecha as date) ='" & FechaCorta2 & "' and T.Id_Turno=@Turno "
             Dim Conv As SqlDataAdapter = New SqlDataAdapter(Sql, Conexion)
             Conv.SelectCommand.CommandType = CommandType.Text
-            Conv.SelectCommand.Parameters.AddWithValue("@Placa", Temp)
-            Conv.SelectCommand.Parameters.AddWithValue("@Turno", Turn)
+            Conv.SelectCommand.Parameters.AddWithValue("@Placa", Placa)
+            Conv.SelectCommand.Parameters.AddWithValue("@Turno", IdTurno)
             Dim tabla As DataTable = New DataTable
             Conv.Fill(tabla)
             ' If no turn matches, Rows(0) throws. The message is shown, and TxtEstado and
@@ -460,9 +460,9 @@ Public Class Frm_Lavadero
 
         Enlace()
         Try
-            ' The four per-type counts shown here come from Pruebatext, so Pruebatext must run
-            ' before this method. When all four are zero, the query is skipped and the day's sales
-            ' show as zero.
+            ' The four per-type counts shown here come from ContarVehiculos, so ContarVehiculos
+            ' must run before this method. When all four are zero, the query is skipped and the
+            ' day's sales show as zero.
             If Val(TxtMoto.Text) > 0 Or Val(TxtMCarro.Text) > 0 Or Val(TxtAutomovil.Text) > 0 Or Val(TxtCami.Text) > 0 Then
                 ' Adds finalized oil-change costs to finalized wash charges for the FechaCorta2
                 ' day, with coalesce turning a missing price into 0. Example: lavada 10000,
@@ -512,9 +512,9 @@ Public Class Frm_Lavadero
             MostrarVehiculos()
             TxtEstado.Text = ""
             EstadoServicioVehiculo = ""
-            ' Pruebatext fills the per-type counts that VentasDia checks, so these two calls must
-            ' stay in this order.
-            Pruebatext()
+            ' ContarVehiculos fills the per-type counts that VentasDia checks, so these two calls
+            ' must stay in this order.
+            ContarVehiculos()
             VentasDia()
         End If
 
@@ -573,8 +573,8 @@ Public Class Frm_Lavadero
     Private Sub DGV_Vehiculos_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_Vehiculos.CellContentClick
         ' Column 3 is read as the plate and column 0 as the turn id. Column 0 is the one hidden in
         ' MostrarVehiculos. EstadoServicio filters on both values.
-        Temp = DGV_Vehiculos.CurrentRow.Cells(3).Value
-        Turn = DGV_Vehiculos.CurrentRow.Cells(0).Value
+        Placa = DGV_Vehiculos.CurrentRow.Cells(3).Value
+        IdTurno = DGV_Vehiculos.CurrentRow.Cells(0).Value
         EstadoServicio()
         Botonservicio()
 
@@ -622,7 +622,7 @@ Public Class Frm_Lavadero
         LlenarcomboEmpleado2()
         LlenarcomboEmpleadoMeca2()
         MostrarVehiculos()
-        Pruebatext()
+        ContarVehiculos()
         VentasDia()
 
     End Sub

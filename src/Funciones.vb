@@ -35,7 +35,7 @@ Public Class Funciones
             Comando = New SqlCommand("INSERT INTO TURNO (Fecha, Estado, Id_Empleado, Descripcion)
                 VALUES (@Fecha, 'Pendiente', @Empleado, @Descripcion); SELECT SCOPE_IDENTITY()", Conexion)
             Comando.Parameters.AddWithValue("@Fecha", Reg.FechaTurno)
-            Comando.Parameters.AddWithValue("@Empleado", Reg.Idmpleado)
+            Comando.Parameters.AddWithValue("@Empleado", Reg.IdEmpleado)
             Comando.Parameters.AddWithValue("@Descripcion", Reg.Descripcion)
             Dim idTurno As Integer = Comando.ExecuteScalar
 

@@ -10,7 +10,7 @@ Module ModConexion
     Public Estado As String = "Desconectado"
 
     Public FechaCorta, FechaCorta2, Fecha3 As String
-    Public IdVehiculo, IdtVehiculo, Turn As Integer
+    Public IdVehiculo, IdtVehiculo, IdTurno As Integer
     Public EstadoServicioVehiculo As String = ""
     ' Fc: meses hasta el proximo cambio de aceite; Fechas: fecha de ese cambio.
     Public Fc As Integer

@@ -10,7 +10,7 @@ Public Class Propiedades
     Public Property Descripcion As String
 
     Public Property FechaTurno As Date
-    Public Property Idmpleado As Integer
+    Public Property IdEmpleado As Integer
     Public Property IdVehiculo As Integer
     Public Property Lavada As Double
     Public Property Brillada As Double
