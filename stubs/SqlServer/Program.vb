@@ -218,7 +218,7 @@ Class Sesion
             Case &HE7 ' NVARCHAR
                 r.ReadBytes(7)
                 Dim n = r.ReadUInt16()
-                If n = &HFFFF Then Return p
+                If n = UShort.MaxValue Then Return p
                 ' Unknown lets PostgreSQL type the string from where it stands, as SQL Server
                 ' converts a string to the date or number that it is compared with.
                 p.NpgsqlDbType = NpgsqlDbType.Unknown
